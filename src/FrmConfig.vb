@@ -82,6 +82,7 @@ Friend Class FrmConfig
     End Sub
 
     Private Sub CmdWindowReplace_Click(sender As Object, e As System.EventArgs) Handles CmdWindowReplace.Click
-
+        ' The bar that opened the dialog is placed at once; nothing is saved until Valider.
+        CType(Owner, FrmPrinc).PlaceWindow(CmbAncrage.SelectedIndex, New Size(CInt(UDSizeX.Value), CInt(UDSizeY.Value)))
     End Sub
 End Class

@@ -193,7 +193,7 @@ Partial Class FrmPrinc
         Me.Name = "FrmPrinc"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "FrmPrinc"
         Me.TopMost = True
         TableLayoutPanel.ResumeLayout(False)

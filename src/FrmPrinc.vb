@@ -13,6 +13,15 @@ Class FrmPrinc
     Private mtLbl(3) As Label
     Private mUseSize As Boolean
 
+    Private Enum EHisto
+        Lan2Lan = 0
+        Lan2Wan = 1
+        Wan2Lan = 2
+        Reject = 3
+        ' WAN to WAN has no slot of its own: it is counted with Reject, in the "Autre" label.
+        Wan2Wan = Reject
+    End Enum
+
     Protected Overrides ReadOnly Property CreateParams As System.Windows.Forms.CreateParams
         Get
             Dim cp As System.Windows.Forms.CreateParams = MyBase.CreateParams
@@ -30,6 +39,8 @@ Class FrmPrinc
             mListener.StopListen()
             mListener = Nothing
         End If
+        ' Under Mono the tray icon does not join the form's components, so it goes with the bar here.
+        NI.Dispose()
     End Sub
 
     Private Sub FrmPrinc_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -95,22 +106,31 @@ Class FrmPrinc
 
         Me.TopMost = My.Settings.TopMost
         Me.Opacity = My.Settings.Transparency / 100.0
+        PlaceWindow(My.Settings.Ancrage, My.Settings.Taille)
+
+        mUseSize = My.Settings.UseSize
+    End Sub
+
+    ''' <summary>
+    ''' Gives the bar its size, then places it by the anchor: LoadConfig passes the settings,
+    ''' Repositionner the values of the dialog.
+    ''' </summary>
+    Friend Sub PlaceWindow(pAncrage As Integer, pTaille As Size)
+        Me.Size = pTaille
         ' Ancrage packs the screen index times two plus the edge. For example, 3 means screen 1,
         ' bottom edge. A value past the last screen places the form at that screen's working-area
         ' origin.
-        If My.Settings.Ancrage >= Screen.AllScreens.Length * 2 Then
+        If pAncrage >= Screen.AllScreens.Length * 2 Then
             Me.Location = Screen.AllScreens(Screen.AllScreens.Length - 1).WorkingArea.Location
         Else
-            Me.Width = Screen.AllScreens(My.Settings.Ancrage \ 2).WorkingArea.Width
-            Me.Left = Screen.AllScreens(My.Settings.Ancrage \ 2).WorkingArea.Left
-            If My.Settings.Ancrage Mod 2 = 0 Then
+            Me.Width = Screen.AllScreens(pAncrage \ 2).WorkingArea.Width
+            Me.Left = Screen.AllScreens(pAncrage \ 2).WorkingArea.Left
+            If pAncrage Mod 2 = 0 Then
                 Me.Top = 0
             Else
-                Me.Top = Screen.AllScreens(My.Settings.Ancrage \ 2).WorkingArea.Top + Screen.AllScreens(My.Settings.Ancrage \ 2).WorkingArea.Height - Me.Height
+                Me.Top = Screen.AllScreens(pAncrage \ 2).WorkingArea.Top + Screen.AllScreens(pAncrage \ 2).WorkingArea.Height - Me.Height
             End If
         End If
-
-        mUseSize = My.Settings.UseSize
     End Sub
 
     Private Sub StopListener()
@@ -192,6 +212,8 @@ Class FrmPrinc
     End Sub
 
     Private Sub DéplacerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DéplacerToolStripMenuItem.Click
-
+        ' The next anchor position, back to 0 after the last screen's bottom edge.
+        My.Settings.Ancrage = (My.Settings.Ancrage + 1) Mod (Screen.AllScreens.Length * 2)
+        PlaceWindow(My.Settings.Ancrage, My.Settings.Taille)
     End Sub
 End Class

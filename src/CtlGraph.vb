@@ -130,6 +130,7 @@ Partial Friend Class CtlGraph
             e.Graphics.DrawLine(p2, (l * mGridSize) - mXMove, 0, l * mGridSize - mXMove, Height)
             l += 1
         Next
+        p2.Dispose()
         Dim lTmp As IGrpSerie
         SyncLock mValues
             For Each lTmp In mValues
@@ -167,7 +168,10 @@ Partial Friend Class CtlGraph
         p2.DashStyle = DashStyle.Solid
         ' Equal bounds would divide by zero at the scale below, and an empty list has nothing to
         ' draw.
-        If pMin = pMax Or values.Count = 0 Then Return
+        If pMin = pMax Or values.Count = 0 Then
+            p2.Dispose()
+            Return
+        End If
         ' Points are right-aligned so the newest one sits at the right edge. With width 300, 100
         ' points and step 2, drawing starts at x = 100.
         lStart = Me.Width - values.Count * mStep
@@ -183,13 +187,16 @@ Partial Friend Class CtlGraph
             If l > 0 Then pGraphic.DrawLine(p2, lPN, lP)
 
         Next
+        p2.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(pevent)
         Dim lRect As Rectangle
         lRect = New Rectangle(0, 0, Width, Height)
-        pevent.Graphics.FillRectangle(New SolidBrush(BackColor), lRect)
+        Using lBrush As New SolidBrush(BackColor)
+            pevent.Graphics.FillRectangle(lBrush, lRect)
+        End Using
     End Sub
 
     Public Interface IGrpSerie
@@ -421,10 +428,10 @@ Partial Friend Class CtlGraph
         ' Handlers are raised before the repaint, so points they add on this tick are drawn by the
         ' Invalidate below.
         RaiseEvent RefreshGraphic(Me)
-        ' The offset wraps at mGridSize * mStep. With the defaults 12 and 2 it runs 0, 2, … 22 and
-        ' then returns to 0 at 24. That is the spacing of the vertical lines drawn in OnPaint, so
-        ' the grid seems to scroll left without a jump.
-        mXMove = (mXMove + mStep) Mod (mGridSize * mStep)
+        ' The offset wraps at 2 * mGridSize, the spacing of the vertical lines drawn in OnPaint, so
+        ' the grid seems to scroll left without a jump whatever the step. With the defaults 12 and
+        ' 2 it runs 0, 2, … 22 and then returns to 0 at 24.
+        mXMove = (mXMove + mStep) Mod (mGridSize * 2)
         Invalidate()
     End Sub
 End Class

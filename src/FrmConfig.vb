@@ -54,8 +54,9 @@ Friend Class FrmConfig
                 .Add("Ecran " & i.ToString() & " Bas")
             Next
         End With
-        ' The saved index must be below twice the current screen count.
-        CmbAncrage.SelectedIndex = My.Settings.Ancrage
+        ' A saved index past the current screens (one since unplugged) shows the last screen's top
+        ' edge, where the bar then stands.
+        CmbAncrage.SelectedIndex = If(My.Settings.Ancrage < CmbAncrage.Items.Count, My.Settings.Ancrage, CmbAncrage.Items.Count - 2)
 
         'Taille
         If UDSizeX.Maximum < My.Settings.Taille.Width Then

@@ -126,7 +126,7 @@ Class FrmPrinc
             Me.Width = Screen.AllScreens(pAncrage \ 2).WorkingArea.Width
             Me.Left = Screen.AllScreens(pAncrage \ 2).WorkingArea.Left
             If pAncrage Mod 2 = 0 Then
-                Me.Top = 0
+                Me.Top = Screen.AllScreens(pAncrage \ 2).WorkingArea.Top
             Else
                 Me.Top = Screen.AllScreens(pAncrage \ 2).WorkingArea.Top + Screen.AllScreens(pAncrage \ 2).WorkingArea.Height - Me.Height
             End If

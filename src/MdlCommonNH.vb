@@ -62,11 +62,12 @@ Module MdlCommonNH
 
     '-----------------------------------------------------------------------------------
     ' Retourne un nombre aléatoire dans une intervalle
+    ' One generator for all calls: new ones made in the same clock tick give the same values.
+    Private mRandom As New Random
     Public Function Rand(ByVal pMin As Integer, ByVal pMax As Integer) As Integer
-        Dim lRandom As New Random
         ' The upper bound is exclusive, so Rand(1, 6) returns 1 to 5. A pMin greater than pMax
         ' throws ArgumentOutOfRangeException.
-        Rand = lRandom.Next(pMin, pMax)
+        Rand = mRandom.Next(pMin, pMax)
     End Function
 
     '-----------------------------------------------------------------------------------
@@ -851,6 +852,7 @@ Module MdlCommonNH
         ' The overlay is drawn from the top-left corner at its own pixel size, whatever its
         ' resolution, and parts outside the background are cut off.
         GFX.DrawImage(ImageOver, New System.Drawing.Rectangle(0, 0, ImageOver.Width, ImageOver.Height))
+        GFX.Dispose()
 
         If pDisposeSourceImages Then
             ImageFond.Dispose()
@@ -884,12 +886,12 @@ Module MdlCommonNH
 
         If Not pCorrected Then
             ' Each output channel gets the same weighted sum of red, green and blue, so the result
-            ' is grey, and alpha passes unchanged. These weights add up to 1.5, so (100, 100, 100)
-            ' becomes 150, and values are capped at 255.
+            ' is grey, and alpha passes unchanged. Each weight is a third, so grey pixels keep their
+            ' level.
             ColorMatrix = New System.Drawing.Imaging.ColorMatrix(New Single()() _
-            {New Single() {0.5F, 0.5F, 0.5F, 0, 0},
-             New Single() {0.5F, 0.5F, 0.5F, 0, 0},
-             New Single() {0.5F, 0.5F, 0.5F, 0, 0},
+            {New Single() {1 / 3.0F, 1 / 3.0F, 1 / 3.0F, 0, 0},
+             New Single() {1 / 3.0F, 1 / 3.0F, 1 / 3.0F, 0, 0},
+             New Single() {1 / 3.0F, 1 / 3.0F, 1 / 3.0F, 0, 0},
              New Single() {0, 0, 0, 1, 0},
              New Single() {0, 0, 0, 0, 1}})
         Else
@@ -917,6 +919,7 @@ Module MdlCommonNH
                       Attributes)
 
         GFX.Dispose()
+        Attributes.Dispose()
 
         ' The source is disposed only after drawing has read all of its pixels.
         If pDispose Then pImageSource.Dispose()

@@ -137,12 +137,16 @@ Public Class FrmPrincTests
 
     <Fact>
     Public Sub Configurer_ValiderSavesAndTheBarReloads_AnnulerKeeps()
+        ' The saved anchor names a screen that is gone: the dialog shows the last screen's top.
+        My.Settings.Ancrage = Screen.AllScreens.Length * 2
         OpenBar()
         Dim lItems As New List(Of String)
+        Dim lAncrage As Object = Nothing
         InDialog(Sub(pDialog)
                      For Each lItem As Object In pDialog.CmbInterface.Items
                          lItems.Add(lItem.ToString)
                      Next
+                     lAncrage = pDialog.CmbAncrage.SelectedItem
                      pDialog.CmbInterface.SelectedIndex = lItems.IndexOf("lo")
                      pDialog.UDSizeY.Value = 150
                      pDialog.UDTransparency.Value = 80
@@ -150,6 +154,7 @@ Public Class FrmPrincTests
                      pDialog.CmdOK.PerformClick()
                  End Sub)
         Assert.Equal("<aucun>", lItems(0))
+        Assert.Equal($"Ecran {Screen.AllScreens.Length - 1} Haut", lAncrage)
         Assert.Contains("lo", lItems)
         My.Settings.Reload()
         Assert.Equal({"lo", "150", "80", "False"}, {My.Settings.InterfaceName, CStr(My.Settings.Taille.Height), CStr(My.Settings.Transparency), CStr(My.Settings.TopMost)})

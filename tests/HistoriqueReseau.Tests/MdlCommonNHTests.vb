@@ -92,7 +92,7 @@ Public Class MdlCommonNHTests
     Public Sub ImagesAndHashes()
         Dim lGray As New Bitmap(1, 1)
         lGray.SetPixel(0, 0, Color.FromArgb(100, 100, 100))
-        Assert.Equal(Color.FromArgb(150, 150, 150).ToArgb, CType(Img_GrayScale(lGray), Bitmap).GetPixel(0, 0).ToArgb)
+        Assert.Equal(Color.FromArgb(100, 100, 100).ToArgb, CType(Img_GrayScale(lGray), Bitmap).GetPixel(0, 0).ToArgb)
         Dim lRed As New Bitmap(1, 1)
         lRed.SetPixel(0, 0, Color.Red)
         Assert.InRange(CType(Img_GrayScale(lRed, True), Bitmap).GetPixel(0, 0).G, CByte(75), CByte(78))

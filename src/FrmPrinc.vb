@@ -47,10 +47,10 @@ Class FrmPrinc
         Dim lColorA As Integer = 239
         Dim lColorB As Integer = 127
 
-        mtLbl(0) = LblLan
-        mtLbl(1) = LblToWan
-        mtLbl(2) = LblFromWan
-        mtLbl(3) = LblReject
+        mtLbl(EHisto.Lan2Lan) = LblLan
+        mtLbl(EHisto.Lan2Wan) = LblToWan
+        mtLbl(EHisto.Wan2Lan) = LblFromWan
+        mtLbl(EHisto.Reject) = LblReject
 
         LblLan.BackColor = Color.FromArgb(lColorA, lColorB, lColorB)
         LblToWan.BackColor = Color.FromArgb(lColorB, lColorA, lColorB)
@@ -66,14 +66,14 @@ Class FrmPrinc
         Next
 
         Dim lTransparent As Integer = 128
-        mtHisto(0) = New CtlGraph.ClsSerie("Lan to Lan", Color.FromArgb(lTransparent, 255, 0, 0))
-        mtHisto(1) = New CtlGraph.ClsSerie("Lan to Wan", Color.FromArgb(lTransparent, 0, 255, 0))
-        mtHisto(2) = New CtlGraph.ClsSerie("Wan to Lan", Color.FromArgb(lTransparent, 0, 0, 255))
-        mtHisto(3) = New CtlGraph.ClsSerie("Reject", Color.FromArgb(lTransparent, 255, 255, 255))
-        Graph.AddSerie(mtHisto(3))
-        Graph.AddSerie(mtHisto(0))
-        Graph.AddSerie(mtHisto(1))
-        Graph.AddSerie(mtHisto(2))
+        mtHisto(EHisto.Lan2Lan) = New CtlGraph.ClsSerie("Lan to Lan", Color.FromArgb(lTransparent, 255, 0, 0))
+        mtHisto(EHisto.Lan2Wan) = New CtlGraph.ClsSerie("Lan to Wan", Color.FromArgb(lTransparent, 0, 255, 0))
+        mtHisto(EHisto.Wan2Lan) = New CtlGraph.ClsSerie("Wan to Lan", Color.FromArgb(lTransparent, 0, 0, 255))
+        mtHisto(EHisto.Reject) = New CtlGraph.ClsSerie("Reject", Color.FromArgb(lTransparent, 255, 255, 255))
+        Graph.AddSerie(mtHisto(EHisto.Reject))
+        Graph.AddSerie(mtHisto(EHisto.Lan2Lan))
+        Graph.AddSerie(mtHisto(EHisto.Lan2Wan))
+        Graph.AddSerie(mtHisto(EHisto.Wan2Lan))
         LoadConfig()
 
         Graph.Activate = True
@@ -148,19 +148,19 @@ Class FrmPrinc
             ' destination at 30.
             If IsPublicIp(ptData, lOffsetIp + 12) Then
                 If IsPublicIp(ptData, lOffsetIp + 16) Then
-                    mtValues(CInt(EHisto.Wan2Wan)) += IIF(mUseSize, ptData.Length, 1)
+                    mtValues(EHisto.Wan2Wan) += IIF(mUseSize, ptData.Length, 1)
                 Else
-                    mtValues(CInt(EHisto.Wan2Lan)) += IIF(mUseSize, ptData.Length, 1)
+                    mtValues(EHisto.Wan2Lan) += IIF(mUseSize, ptData.Length, 1)
                 End If
             Else
                 If IsPublicIp(ptData, lOffsetIp + 16) Then
-                    mtValues(CInt(EHisto.Lan2Wan)) += IIF(mUseSize, ptData.Length, 1)
+                    mtValues(EHisto.Lan2Wan) += IIF(mUseSize, ptData.Length, 1)
                 Else
-                    mtValues(CInt(EHisto.Lan2Lan)) += IIF(mUseSize, ptData.Length, 1)
+                    mtValues(EHisto.Lan2Lan) += IIF(mUseSize, ptData.Length, 1)
                 End If
             End If
         Else
-            mtValues(CInt(EHisto.Reject)) += IIF(mUseSize, ptData.Length, 1)
+            mtValues(EHisto.Reject) += IIF(mUseSize, ptData.Length, 1)
         End If
     End Sub
 

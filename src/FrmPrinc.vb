@@ -189,20 +189,20 @@ Class FrmPrinc
         End If
         mTick = TickCount
 
-        Dim lToolTip As String
+        Dim lFormat As String
 
         For I As Integer = 0 To mtValues.GetUpperBound(0)
             mtHisto(I).AddPoint(mtValues(I))
 
-            lToolTip = CStr(mtLbl(I).Tag) & Environment.NewLine
+            lFormat = CStr(mtLbl(I).Tag) & Environment.NewLine
             If mtLbl(I) IsNot Nothing Then
                 If mUseSize Then
-                    lToolTip &= "Min : {0:0.00}" & Environment.NewLine & "Moy : {1:0.00}" & Environment.NewLine & "Act : {2:0.00}" & Environment.NewLine & "Max : {3:0.00}"
+                    lFormat &= "Min : {0:0.00}" & Environment.NewLine & "Moy : {1:0.00}" & Environment.NewLine & "Act : {2:0.00}" & Environment.NewLine & "Max : {3:0.00}"
                     ' Byte counts are shown in kilobytes. For example, 3072 shows as 3.00.
-                    mtLbl(I).Text = String.Format(lToolTip, mtHisto(I).MinValue / 1024, mtHisto(I).MoyValue / 1024, mtValues(I) / 1024, mtHisto(I).MaxValue / 1024)
+                    mtLbl(I).Text = String.Format(lFormat, mtHisto(I).MinValue / 1024, mtHisto(I).MoyValue / 1024, mtValues(I) / 1024, mtHisto(I).MaxValue / 1024)
                 Else
-                    lToolTip &= "Min : {0}" & Environment.NewLine & "Moy : {1:0.00}" & Environment.NewLine & "Act : {2}" & Environment.NewLine & "Max : {3}"
-                    mtLbl(I).Text = String.Format(lToolTip, mtHisto(I).MinValue, mtHisto(I).MoyValue, mtValues(I), mtHisto(I).MaxValue)
+                    lFormat &= "Min : {0}" & Environment.NewLine & "Moy : {1:0.00}" & Environment.NewLine & "Act : {2}" & Environment.NewLine & "Max : {3}"
+                    mtLbl(I).Text = String.Format(lFormat, mtHisto(I).MinValue, mtHisto(I).MoyValue, mtValues(I), mtHisto(I).MaxValue)
                 End If
             End If
             ' Counters are cleared after each point, so every point is the total for one refresh

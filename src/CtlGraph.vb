@@ -116,27 +116,27 @@ Partial Friend Class CtlGraph
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
         Dim l As Integer
-        Dim p2 As Pen
-        p2 = New Pen(ForeColor)
+        Dim lPen As Pen
+        lPen = New Pen(ForeColor)
         ' The For loop and the extra l += 1 both advance l, so horizontal lines fall every 2 *
         ' mGridSize pixels.
         For l = 0 To (Me.Height / mGridSize) + 1
-            e.Graphics.DrawLine(p2, 0, Height - l * mGridSize, Width, Height - l * mGridSize)
+            e.Graphics.DrawLine(lPen, 0, Height - l * mGridSize, Width, Height - l * mGridSize)
             l += 1
         Next
         ' This loop also steps l by 2, and the two extra iterations keep the right edge covered
         ' once the lines are shifted left by mXMove.
         For l = 0 To (Width / mGridSize) + 2
-            e.Graphics.DrawLine(p2, (l * mGridSize) - mXMove, 0, l * mGridSize - mXMove, Height)
+            e.Graphics.DrawLine(lPen, (l * mGridSize) - mXMove, 0, l * mGridSize - mXMove, Height)
             l += 1
         Next
-        p2.Dispose()
-        Dim lTmp As IGrpSerie
+        lPen.Dispose()
+        Dim lSerie As IGrpSerie
         SyncLock mValues
-            For Each lTmp In mValues
+            For Each lSerie In mValues
                 ' The top entry's min and max are passed down, so every series in a group shares
                 ' one vertical scale.
-                Me.DrawGroupe(e.Graphics, lTmp, lTmp.MinValue, lTmp.MaxValue)
+                Me.DrawGroupe(e.Graphics, lSerie, lSerie.MinValue, lSerie.MaxValue)
             Next
         End SyncLock
         ControlPaint.DrawBorder3D(e.Graphics, 0, 0, Me.Width, Me.Height, Border3DStyle.Sunken)
@@ -159,17 +159,17 @@ Partial Friend Class CtlGraph
         Dim lyRef As Double
         Dim lPN As PointF
         Dim lP As PointF
-        Dim p2 As Pen
+        Dim lPen As Pen
         Dim values As List(Of Integer)
-        p2 = New Pen(pSerie.ForeColor, 1)
+        lPen = New Pen(pSerie.ForeColor, 1)
         values = New List(Of Integer)
         ' Drawing iterates this copy, not the series' live list.
         values.AddRange(pSerie.Values)
-        p2.DashStyle = DashStyle.Solid
+        lPen.DashStyle = DashStyle.Solid
         ' Equal bounds would divide by zero at the scale below, and an empty list has nothing to
         ' draw.
         If pMin = pMax Or values.Count = 0 Then
-            p2.Dispose()
+            lPen.Dispose()
             Return
         End If
         ' Points are right-aligned so the newest one sits at the right edge. With width 300, 100
@@ -184,10 +184,10 @@ Partial Friend Class CtlGraph
             ' being drawn.
             lPN = lP
             lP = New PointF(lStart + (l * mStep), lyRef - ((values(l) - pMin) * lRef))
-            If l > 0 Then pGraphic.DrawLine(p2, lPN, lP)
+            If l > 0 Then pGraphic.DrawLine(lPen, lPN, lP)
 
         Next
-        p2.Dispose()
+        lPen.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)

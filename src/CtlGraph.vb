@@ -192,10 +192,8 @@ Partial Friend Class CtlGraph
 
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(pevent)
-        Dim lRect As Rectangle
-        lRect = New Rectangle(0, 0, Width, Height)
         Using lBrush As New SolidBrush(BackColor)
-            pevent.Graphics.FillRectangle(lBrush, lRect)
+            pevent.Graphics.FillRectangle(lBrush, New Rectangle(0, 0, Width, Height))
         End Using
     End Sub
 

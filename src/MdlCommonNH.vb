@@ -106,12 +106,10 @@ Module MdlCommonNH
         ' Non-negative values are widened unchanged.
         If pValue >= 0 Then Return pValue
 
-        Dim lOffset As ULong
         ' A negative value maps to its 32-bit two's complement reading, pValue + 2^32. Example: -1
         ' gives &H7FFFFFFF + &H7FFFFFFF + 1 = &HFFFFFFFF, and Integer.MinValue gives &H80000000.
         ' For negative pValue, pValue - Integer.MinValue cannot overflow.
-        lOffset = &H7FFFFFFFUL + CULng(pValue - Integer.MinValue) + 1UL
-        Return lOffset
+        Return &H7FFFFFFFUL + CULng(pValue - Integer.MinValue) + 1UL
     End Function
 
 
@@ -175,10 +173,10 @@ Module MdlCommonNH
     Public Function ByteArrayToUShortCRC(ByVal ptByte() As Byte) As UShort
         ' The CRC is read from the last two bytes, low byte first as Modbus sends it. Example:
         ' {.., &H21, &H43} gives &H4321. Arrays shorter than two bytes return 0.
-        Dim pIndex As Integer = ptByte.GetUpperBound(0)
-        If pIndex < 1 Then Return 0
+        Dim lIndex As Integer = ptByte.GetUpperBound(0)
+        If lIndex < 1 Then Return 0
 
-        Return CType(CType((ptByte(pIndex) * 256), UShort) + ptByte(pIndex - 1), UShort)
+        Return CType(ptByte(lIndex) * 256 + ptByte(lIndex - 1), UShort)
     End Function
     '=========================================================================
     ' Convertit un UShort en tableau de bytes ( avec considérations CRC )
@@ -190,10 +188,10 @@ Module MdlCommonNH
     Public Function UShortToByteArrayCRC(ByVal pCRC As UShort) As Byte()
         ' This is the inverse of ByteArrayToUShortCRC, low byte first. That is the opposite of
         ' ToByteArray(UShort), which puts the high byte first.
-        Dim ptByte(1) As Byte
-        ptByte(0) = CByte(pCRC And &HFF)
-        ptByte(1) = CByte((pCRC And &HFF00) \ &H100)
-        Return ptByte
+        Dim ltByte(1) As Byte
+        ltByte(0) = CByte(pCRC And &HFF)
+        ltByte(1) = CByte((pCRC And &HFF00) \ &H100)
+        Return ltByte
     End Function
 
 
@@ -714,7 +712,7 @@ Module MdlCommonNH
             If mTC_LastValue = 0 And mTC_TranslateValue = 0 Then
                 mTC_LastValue = (Environment.TickCount)
                 If mTC_LastValue >= 0 Then
-                    mTC_TranslateValue = CLng(mTC_LastValue)
+                    mTC_TranslateValue = mTC_LastValue
                 Else
                     mTC_TranslateValue = (mTC_LastValue And Integer.MaxValue) Or &H10000000
                 End If

@@ -256,25 +256,25 @@ Module MdlCommonNH
     ' 0D = D pour l'indice N°2  ( 0  = valeur B 8 4 2 1 = 0 0 0 0)
     '=========================================================================
     Public Function Hex2BoolArray(ByVal pStr As String) As Boolean()
-        Dim s As String = ""
+        Dim lReversed As String = ""
         ' Each hex character gives four flags; an empty string gives an empty array.
-        Dim sb(pStr.Length * 4 - 1) As Boolean
+        Dim ltBool(pStr.Length * 4 - 1) As Boolean
         ' The string is reversed so that its last character supplies flags 0 to 3, the one before
         ' it flags 4 to 7, and so on.
         For lK As Integer = pStr.Length - 1 To 0 Step -1
-            s = s & pStr.Substring(lK, 1)
+            lReversed = lReversed & pStr.Substring(lK, 1)
         Next
-        For lk As Integer = 0 To s.Length - 1
-            Dim bb As Integer = Integer.Parse(s.Substring(lk, 1), Globalization.NumberStyles.HexNumber)
+        For lk As Integer = 0 To lReversed.Length - 1
+            Dim lDigit As Integer = Integer.Parse(lReversed.Substring(lk, 1), Globalization.NumberStyles.HexNumber)
             ' Within one character, flags go from bit value 1 up to 8. Example: "0D" gives True,
             ' False, True, True, False, False, False, False. A character that is not a hex digit
             ' throws a FormatException.
-            sb(lk * 4 + 0) = (bb And 1) > 0 '# 0001
-            sb(lk * 4 + 1) = (bb And 2) > 0 '# 0010
-            sb(lk * 4 + 2) = (bb And 4) > 0 '# 0100
-            sb(lk * 4 + 3) = (bb And 8) > 0 '# 1000
+            ltBool(lk * 4 + 0) = (lDigit And 1) > 0 '# 0001
+            ltBool(lk * 4 + 1) = (lDigit And 2) > 0 '# 0010
+            ltBool(lk * 4 + 2) = (lDigit And 4) > 0 '# 0100
+            ltBool(lk * 4 + 3) = (lDigit And 8) > 0 '# 1000
         Next
-        Return sb
+        Return ltBool
     End Function
 
     '=========================================================================
@@ -298,12 +298,12 @@ Module MdlCommonNH
     ' Retourne la valeur du défault du type T ( valeur si inexistant )
     '=========================================================================
     Public Function GetFirstDuplicate(Of T)(ByVal pArray As Generic.IEnumerable(Of T)) As T
-        Dim db() As T = pArray.ToArray
-        For Each lItem As T In db
+        Dim ltItems() As T = pArray.ToArray
+        For Each lItem As T In ltItems
             ' An item counts as a duplicate when its first and last positions differ, compared
             ' with Equals. The result is the earliest element whose value appears again. Cost
             ' grows with the square of the length.
-            If Array.IndexOf(db, lItem) = Array.LastIndexOf(db, lItem) Then Continue For
+            If Array.IndexOf(ltItems, lItem) = Array.LastIndexOf(ltItems, lItem) Then Continue For
             Return lItem
         Next
         ' This is the default of T, so for value types a duplicated 0 or False cannot be told

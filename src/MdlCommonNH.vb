@@ -383,10 +383,10 @@ Module MdlCommonNH
     '=========================================================================
     ' Conversion Char -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Char) As Byte()
+    Public Function ToByteArray(ByVal pValue As Char) As Byte()
         ' BitConverter follows the machine's byte order; on little-endian Windows, Reverse puts
         ' the most significant byte first. Example: 'A' (U+0041) gives {&H00, &H41}.
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Conversion Byte -> ArrayBytes
@@ -399,63 +399,63 @@ Module MdlCommonNH
     '=========================================================================
     ' Conversion SByte -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As SByte) As Byte()
-        If pStr >= 0 Then Return ToByteArray(CByte(pStr))
+    Public Function ToByteArray(ByVal pValue As SByte) As Byte()
+        If pValue >= 0 Then Return ToByteArray(CByte(pValue))
         ' A negative value maps to its two's complement byte. Example: -1 gives &HFF and -128
         ' gives &H80.
-        Return ToByteArray(CByte(&H100 + pStr))
+        Return ToByteArray(CByte(&H100 + pValue))
     End Function
     '=========================================================================
     ' Conversion UShort -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As UShort) As Byte()
+    Public Function ToByteArray(ByVal pValue As UShort) As Byte()
         ' Example: &H1234 gives {&H12, &H34}.
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un Int16 -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Int16) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As Int16) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un UInt32 -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As UInt32) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As UInt32) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un Int32 -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Int32) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As Int32) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un UInt64 -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As UInt64) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As UInt64) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
 
     '=========================================================================
     ' Convertit un Int64 -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Int64) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As Int64) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un Single (Float) -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Single) As Byte()
+    Public Function ToByteArray(ByVal pValue As Single) As Byte()
         ' These are the IEEE 754 bits, most significant byte first. Example: 1.0F gives {&H3F,
         ' &H80, &H00, &H00}.
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
     '=========================================================================
     ' Convertit un Double (Double) -> ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Double) As Byte()
-        Return System.BitConverter.GetBytes(pStr).Reverse.ToArray
+    Public Function ToByteArray(ByVal pValue As Double) As Byte()
+        Return System.BitConverter.GetBytes(pValue).Reverse.ToArray
     End Function
 
     '=========================================================================
@@ -492,11 +492,11 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Char en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Char)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Char)) As Byte()
         ' Each Char becomes two bytes, high byte first, with no text encoding. ToByteArray(String)
         ' uses UTF-8 instead.
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Char In pStr
+        For Each lValue As Char In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -504,9 +504,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Byte en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Byte)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Byte)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Byte In pStr
+        For Each lValue As Byte In pList
             list.Add(lValue)
         Next
         Return list.ToArray
@@ -514,9 +514,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de SByte en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of SByte)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of SByte)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As SByte In pStr
+        For Each lValue As SByte In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -525,9 +525,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Int32 en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Int32)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Int32)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Int32 In pStr
+        For Each lValue As Int32 In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -535,9 +535,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de UInt32 en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of UInt32)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of UInt32)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As UInt32 In pStr
+        For Each lValue As UInt32 In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -545,9 +545,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Int64 en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Int64)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Int64)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Int64 In pStr
+        For Each lValue As Int64 In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -555,9 +555,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de UInt64 en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of UInt64)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of UInt64)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As UInt64 In pStr
+        For Each lValue As UInt64 In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -566,9 +566,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Single (Float) en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Single)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Single)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Single In pStr
+        For Each lValue As Single In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray
@@ -576,9 +576,9 @@ Module MdlCommonNH
     '=========================================================================
     ' Convertit une liste générique de Double (Double) en ArrayBytes
     '=========================================================================
-    Public Function ToByteArray(ByVal pStr As Generic.IEnumerable(Of Double)) As Byte()
+    Public Function ToByteArray(ByVal pList As Generic.IEnumerable(Of Double)) As Byte()
         Dim list As New Generic.List(Of Byte)
-        For Each lValue As Double In pStr
+        For Each lValue As Double In pList
             list.AddRange(ToByteArray(lValue))
         Next
         Return list.ToArray

@@ -72,7 +72,7 @@ Partial Friend Class CtlGraph
         Set(ByVal value As Integer)
             ' Values below 1 are ignored, but the point limits are still recalculated.
             If value >= 1 Then mStep = value
-            Me.RefreshScreenhSize()
+            Me.RefreshScreenSize()
         End Set
     End Property
 
@@ -99,10 +99,10 @@ Partial Friend Class CtlGraph
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         MyBase.OnResize(e)
-        RefreshScreenhSize()
+        RefreshScreenSize()
     End Sub
 
-    Private Sub RefreshScreenhSize()
+    Private Sub RefreshScreenSize()
         ' Below 40 points the current limits are kept.
         If Me.Width \ mStep < 40 Then Return
         If mValues Is Nothing Then Return
